@@ -1,7 +1,7 @@
 Imports clGestLic
 Imports System.ComponentModel
 Imports Microsoft.Win32
-Imports AuxiliarToolsIber
+Imports AuxiliarMireZo
 
 Friend Module ModUtil
     Friend instancia As New Microsoft.VisualBasic.ApplicationServices.WindowsFormsApplicationBase

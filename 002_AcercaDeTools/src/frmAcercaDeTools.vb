@@ -1,8 +1,8 @@
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
-Imports AuxiliarToolsIber
-Imports AuxiliarToolsIber.clsAuxiliarToolsIber
+Imports AuxiliarMireZo
+Imports AuxiliarMireZo.clsAuxiliarMireZo
 
 Public Class frmAcercaDeTools
 
@@ -22,8 +22,8 @@ Public Class frmAcercaDeTools
     Dim PathAplicacion As String
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
-        Dim clsAuxIb As AuxiliarToolsIber.clsAuxiliarToolsIber
-        clsAuxIb = New clsAuxiliarToolsIber
+        Dim clsAuxIb As AuxiliarMireZo.clsAuxiliarMireZo
+        clsAuxIb = New clsAuxiliarMireZo
 
         clsAuxIb.Ayuda("")
 
