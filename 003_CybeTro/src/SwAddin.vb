@@ -601,9 +601,8 @@ Public Class SwAddin
         Dim iconAssembly As String
 
         iconAssembly = System.Reflection.Assembly.GetExecutingAssembly.Location
-        ' Keeps the assembly's folder by cutting at the last backslash, then restores the
-        ' trailing separator.
-        iconAssembly = Left(iconAssembly, iconAssembly.LastIndexOf("\"))
+        ' Keeps the assembly's folder, then restores the trailing separator.
+        iconAssembly = IO.Path.GetDirectoryName(iconAssembly)
 
         If Not iconAssembly.EndsWith("\") Then
             iconAssembly += "\"

@@ -1,4 +1,4 @@
-Imports AuxiliarToolsMisarix
+Imports AuxiliarMireZo
 
 Public Class ControlPanelTareas
     Inherits System.Windows.Forms.UserControl
@@ -69,7 +69,7 @@ Public Class ControlPanelTareas
     Private Sub PanelTareas_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim dateAct As Date
 
-        clsAuxiliarToolsMisarix.SeleccionarIdioma()
+        clsAuxiliarMireZo.SeleccionarIdioma()
         lbTelefonoSoporte.Text = resources.GetString("lbTelefonoSoporte.Text")
         lbEmailSoporte.Text = resources.GetString("lbEmailSoporte.Text")
 
@@ -197,9 +197,9 @@ Public Class ControlPanelTareas
         Dim AcercaDeUac, AcercaDeFree As Boolean
 
 
-        Dim ObjLicencia As AuxiliarToolsMisarix.clsAuxiliarToolsMisarix
+        Dim ObjLicencia As AuxiliarMireZo.clsAuxiliarMireZo
         Dim PathApp As String
-        ObjLicencia = New AuxiliarToolsMisarix.clsAuxiliarToolsMisarix
+        ObjLicencia = New AuxiliarMireZo.clsAuxiliarMireZo
 
         PathApp = DamePathAplicacion()
         ObjLicencia.AcercaDe_UAC(PathApp, miVersionSW, miVersionToolsSyvanix, AcercaDeUac, AcercaDeFree)

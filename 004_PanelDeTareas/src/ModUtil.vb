@@ -1,0 +1,3 @@
+Friend Module ModUtil
+    Friend resources As ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(ControlPanelTareas))
+End Module
