@@ -13,7 +13,7 @@ Imports VelneNo.ServRefModulos
 ''' Stand-in implementation of both vendor services over a data folder: ListaAplicaciones.xml
 ''' (the catalogue), noticias.rss and one folder per application package.
 ''' </summary>
-<ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, IncludeExceptionDetailInFaults:=True)>
+<ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, IncludeExceptionDetailInFaults:=True, UseSynchronizationContext:=False)>
 Public Class Servidor
     Implements ServiceContractModulo, ServiceContractArchivo
 
