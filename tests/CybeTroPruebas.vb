@@ -1,0 +1,78 @@
+Imports System.IO
+Imports CybeTro
+Imports SolidWorks.Interop.sldworks
+Imports SolidWorks.Interop.swconst
+Imports Xunit
+
+Public Class CybeTroPruebas
+
+    Private ReadOnly Sw As New SldWorks("25.1.0")
+
+    ''' <summary>
+    ''' Installs a list (About, one Free application, a macro for parts and assemblies, a program
+    ''' for drawings, a plug-in for every document) and connects the add-in to the host stand-in.
+    ''' </summary>
+    Public Sub New()
+        NuevaInstalacion()
+        GuardarLista(New List(Of clGestLic.Aplicacion) From {
+            App("AcercaDe", "exe", "1.0.0.0", "0", "SW", 1, 1, 1, 1),
+            App("Libre", "exe", "1.0.0.0", "Free", "SW", 1, 0, 0, 0),
+            App("Taladros", "swp", "2.1.0.0", "2", "SW", 0, 1, 1, 0),
+            App("Planos", "exe", "1.5.0.0", "3", "SW", 0, 0, 0, 1),
+            App("Cotas", "dll", "1.0.0.0", "5", "SW", 0, 1, 1, 1)}, Path.Combine(Instalacion, "ListaAplicaciones.xml"))
+        Assert.True(New SwAddin().ConnectToSW(Sw, 1))
+    End Sub
+
+    Private Function Comando(ByVal Nombre As String) As Comando
+        Return Sw.Comandos.Grupos.Single().Items.Single(Function(c) c.Nombre = Nombre)
+    End Function
+
+    <Fact>
+    Public Sub Conectar_CreaLosComandosYLasCajasDeCadaPestana()
+        Assert.Equal({"Libre", "Taladros", "Planos", "Cotas", "Acerca de..."}, Sw.Comandos.Grupos.Single().Items.Select(Function(c) c.Nombre).ToArray())
+        For Each tipo As swDocumentTypes_e In {swDocumentTypes_e.swDocPART, swDocumentTypes_e.swDocASSEMBLY, swDocumentTypes_e.swDocDRAWING}
+            Dim cajas As List(Of CommandTabBox) = Sw.Comandos.GetCommandTab(tipo, "CybeTro").Cajas
+            Assert.Equal({"Libre|", "Taladros|Planos|Cotas|", "Acerca de...|"},
+                         cajas.Select(Function(c) String.Concat(c.Ids.Select(Function(id) Sw.Comandos.DameComando(id).Nombre & "|"))).ToArray())
+        Next
+        ' ControlPanelTareas needs ElementHost, which Mono lacks: the pane stays empty and the add-in goes on.
+        Assert.True(Sw.Panel.Visible)
+        Assert.Null(Sw.Panel.GetControl())
+    End Sub
+
+    <Fact>
+    Public Sub Habilitar_SigueLosUsosDelTipoDeDocumento()
+        Dim esperado As New Dictionary(Of Integer, Boolean()) From {
+            {swDocumentTypes_e.swDocNONE, {True, False, False, False, True}},
+            {swDocumentTypes_e.swDocPART, {False, True, False, True, True}},
+            {swDocumentTypes_e.swDocASSEMBLY, {False, True, False, True, True}},
+            {swDocumentTypes_e.swDocDRAWING, {False, False, True, True, True}}}
+        For Each tipo As Integer In esperado.Keys
+            Sw.ActiveDoc = If(tipo = swDocumentTypes_e.swDocNONE, Nothing, New ModelDoc2(tipo))
+            Assert.Equal(esperado(tipo), Sw.Comandos.Grupos.Single().Items.Select(Function(c) Sw.Habilitado(c)).ToArray())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ComandoTipo5_LanzaElComplemento()
+        Directory.CreateDirectory(Path.Combine(Instalacion, "Cotas"))
+        File.Copy(GetType(ComplementoPrueba).Assembly.Location, Path.Combine(Instalacion, "Cotas", "Cotas.dll"))
+        AppDomain.CurrentDomain.SetData("ComplementoPrueba", Nothing)
+        Sw.ActiveDoc = New ModelDoc2(swDocumentTypes_e.swDocPART)
+        Sw.Ejecutar(Comando("Cotas"))
+        Assert.Same(Sw, AppDomain.CurrentDomain.GetData("ComplementoPrueba"))
+    End Sub
+
+    <Fact>
+    Public Sub Comandos_AvisanDelContextoYDelFicheroQueFalta()
+        Using dialogos As New Dialogos()
+            Sw.ActiveDoc = Nothing
+            Sw.Ejecutar(Comando("Taladros"))
+            Sw.ActiveDoc = New ModelDoc2(swDocumentTypes_e.swDocDRAWING)
+            Sw.Ejecutar(Comando("Planos"))
+            Assert.Equal("Debe de tener abierto en SolidWorks una pieza o un conjunto para poder ejecutar esta aplicación.", dialogos.Mensajes(0))
+            Assert.StartsWith("No existe el fichero de la aplicación ""Planos""", dialogos.Mensajes(1))
+        End Using
+    End Sub
+
+End Class
