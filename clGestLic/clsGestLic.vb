@@ -27,6 +27,16 @@ Public Class clsGestLic
     End Sub
 
     ''' <summary>
+    ''' Clears the thread's synchronization context for a server call and gives back the one it
+    ''' had. Under Mono a call made on a window's thread may wait for a continuation posted back to
+    ''' that same, blocked thread, until the call times out.
+    ''' </summary>
+    Private Shared Function SinContexto() As Threading.SynchronizationContext
+        SinContexto = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+    End Function
+
+    ''' <summary>
     ''' The file's version, or "" when the file is missing or has none.
     ''' </summary>
     Public Function DameVersionFichero(ByVal Fichero As String) As String
@@ -37,6 +47,7 @@ Public Class clsGestLic
 
     Public Function DameListaAplicaciones(ByRef ListaApps As List(Of Aplicacion)) As Boolean
         Traza("GetFile ListaAplicaciones.xml")
+        Dim contexto As Threading.SynchronizationContext = SinContexto()
         Try
             Dim cliente As New ServiceContractArchivoClient
             Using datos As Stream = cliente.GetFile(Caller, "ListaAplicaciones.xml")
@@ -47,11 +58,14 @@ Public Class clsGestLic
         Catch ex As Exception
             Traza("GetFile ListaAplicaciones.xml: " & ex.Message)
             Return False
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(contexto)
         End Try
     End Function
 
     Public Function DameVersionServidor(ByVal Aplicacion As String, ByRef Version As String) As Boolean
         Traza("dameUltimaVersion " & Aplicacion)
+        Dim contexto As Threading.SynchronizationContext = SinContexto()
         Try
             Dim cliente As New ServiceContractModuloClient
             Version = cliente.dameUltimaVersion(New PonNombreApp1(New PonNombreApp With {.IDCaller = Caller, .NombreApp = Aplicacion})).dameUltimaVersionResult
@@ -60,6 +74,8 @@ Public Class clsGestLic
         Catch ex As Exception
             Traza("dameUltimaVersion " & Aplicacion & ": " & ex.Message)
             Return False
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(contexto)
         End Try
     End Function
 
@@ -68,6 +84,7 @@ Public Class clsGestLic
     ''' </summary>
     Public Function ActualizarAplicacion(ByVal Aplicacion As String, ByVal Carpeta As String, ByRef MsgError As String) As Boolean
         Traza("GetFile " & Aplicacion & ".zip")
+        Dim contexto As Threading.SynchronizationContext = SinContexto()
         Try
             Dim cliente As New ServiceContractArchivoClient
             Dim paquete As New MemoryStream
@@ -87,6 +104,8 @@ Public Class clsGestLic
             MsgError = "No se ha podido actualizar la aplicación " & Aplicacion & " (" & ex.Message & ")"
             Traza(MsgError)
             Return False
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(contexto)
         End Try
     End Function
 
@@ -98,6 +117,7 @@ Public Class clsGestLic
                                       ByVal Email As String, ByVal Contacto As String, ByVal Empresa As String, ByVal Pais As String,
                                       ByVal Maquina As String) As Boolean
         Traza("RegistrarAplicacion " & Aplicacion)
+        Dim contexto As Threading.SynchronizationContext = SinContexto()
         Try
             Dim cliente As New ServiceContractModuloClient
             Dim registro As New PonDatoRegistro With {.IDCaller = Caller, .IDSerie = NumSerie, .IDMaquina = Maquina, .aplicacion = Aplicacion,
@@ -121,6 +141,8 @@ Public Class clsGestLic
         Catch ex As Exception
             Traza("RegistrarAplicacion " & Aplicacion & ": " & ex.Message)
             Return False
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(contexto)
         End Try
     End Function
 

@@ -13,6 +13,9 @@ Public Class CybeTroPruebas
     ''' for drawings, a plug-in for every document) and connects the add-in to the host stand-in.
     ''' </summary>
     Public Sub New()
+        ' Mono's WCF looks up a configured contract through the types of every loaded assembly in
+        ' load order, and PanelDeTareas' types cannot load here: VelneNo must come first.
+        IniciarServidor()
         NuevaInstalacion()
         GuardarLista(New List(Of clGestLic.Aplicacion) From {
             App("AcercaDe", "exe", "1.0.0.0", "0", "SW", 1, 1, 1, 1),

@@ -230,7 +230,7 @@ Namespace Interop.sldworks
 
         Public Function AddControl(ByVal ProgId As String, ByVal LicenseKey As String) As Object
             Try
-                Dim tipo As Type = AppDomain.CurrentDomain.GetAssemblies().SelectMany(Function(a) a.GetExportedTypes()).FirstOrDefault(
+                Dim tipo As Type = AppDomain.CurrentDomain.GetAssemblies().SelectMany(AddressOf Tipos).FirstOrDefault(
                     Function(t) t.FullName = ProgId OrElse CType(t.GetCustomAttribute(GetType(Runtime.InteropServices.ProgIdAttribute)), Runtime.InteropServices.ProgIdAttribute)?.Value = ProgId)
                 Control = Activator.CreateInstance(tipo)
             Catch ex As Exception
@@ -238,6 +238,15 @@ Namespace Interop.sldworks
                 Control = Nothing
             End Try
             Return Control
+        End Function
+
+        ''' <summary>The types of an assembly that can be loaded.</summary>
+        Private Shared Function Tipos(ByVal Ensamblado As Assembly) As IEnumerable(Of Type)
+            Try
+                Return Ensamblado.GetTypes()
+            Catch ex As ReflectionTypeLoadException
+                Return ex.Types.Where(Function(t) t IsNot Nothing)
+            End Try
         End Function
 
         Public Function GetControl() As Object
