@@ -81,7 +81,10 @@ Public Class clsAuxiliarMireZo
         Lanzado = False
         Rechazado = False
         Try
-            Dim inicio As New ProcessStartInfo(PathApp & "AcercaDe.exe", """" & VersionSW & """ """ & VersionTools & """") With {.Verb = "runas", .UseShellExecute = True}
+            ' The install path ends in "\"; with the platform's own separator the program finds its
+            ' libraries beside it wherever it runs.
+            Dim programa As String = (PathApp & "AcercaDe.exe").Replace("\"c, Path.DirectorySeparatorChar)
+            Dim inicio As New ProcessStartInfo(programa, """" & VersionSW & """ """ & VersionTools & """") With {.Verb = "runas", .UseShellExecute = True}
             Process.Start(inicio)
             Lanzado = True
         Catch ex As Win32Exception When ex.NativeErrorCode = 1223
