@@ -29,7 +29,7 @@ Public Class clsAuxiliarMireZo
     ''' Opens the install folder's help page, at Tema when one is given.
     ''' </summary>
     Public Sub Ayuda(ByVal Tema As String)
-        Dim pagina As String = DamePathAplicacion() & "Ayuda.htm"
+        Dim pagina As String = (DamePathAplicacion() & "Ayuda.htm").Replace("\"c, Path.DirectorySeparatorChar)
         If Not String.IsNullOrEmpty(Tema) Then pagina &= "#" & Tema
         Try
             Process.Start(pagina)
@@ -82,7 +82,7 @@ Public Class clsAuxiliarMireZo
         Rechazado = False
         Try
             ' The install path ends in "\"; with the platform's own separator the program finds its
-            ' libraries beside it wherever it runs.
+            ' libraries beside it on any platform.
             Dim programa As String = (PathApp & "AcercaDe.exe").Replace("\"c, Path.DirectorySeparatorChar)
             Dim inicio As New ProcessStartInfo(programa, """" & VersionSW & """ """ & VersionTools & """") With {.Verb = "runas", .UseShellExecute = True}
             Process.Start(inicio)
