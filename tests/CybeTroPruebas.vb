@@ -23,7 +23,9 @@ Public Class CybeTroPruebas
             App("Taladros", "swp", "2.1.0.0", "2", "SW", 0, 1, 1, 0),
             App("Planos", "exe", "1.5.0.0", "3", "SW", 0, 0, 0, 1),
             App("Cotas", "dll", "1.0.0.0", "5", "SW", 0, 1, 1, 1)}, Path.Combine(Instalacion, "ListaAplicaciones.xml"))
-        Assert.True(New SwAddin().ConnectToSW(Sw, 1))
+        Using New Dialogos()
+            Assert.True(New SwAddin().ConnectToSW(Sw, 1))
+        End Using
     End Sub
 
     Private Function Comando(ByVal Nombre As String) As Comando
