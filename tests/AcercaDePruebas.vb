@@ -2,6 +2,7 @@ Imports System.Collections.ObjectModel
 Imports System.IO
 Imports System.Reflection
 Imports AcercaDeTools
+Imports Microsoft.Win32
 Imports Xunit
 
 Public Class AcercaDePruebas
@@ -64,7 +65,24 @@ Public Class AcercaDePruebas
             ventana.btnActualizarTools.PerformClick()
             Assert.Equal("CybeTro 1.0.1.0", File.ReadAllText(Path.Combine(Instalacion, "LEEME.txt")))
             Assert.Equal("Debe reiniciar SolidWorks para cargar la nueva versión de CybeTro", dialogos.Mensajes.Last())
+            Assert.Equal("Se ha actualizado la aplicación CybeTro", ventana.ToolStripStatusLabel1.Text)
             Assert.False(ventana.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Traza_SeGuardaEnElRegistroYAnadeLasLlamadasAlLog()
+        Dim clave As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\SYVANIX\CybeTro")
+        clave.SetValue("EscribirTraza", "0")
+        Dim log As String = Path.Combine(Path.GetTempPath(), "CybeTro.log")
+        File.Delete(log)
+        Using ventana As frmAcercaDeTools = Abrir(), dialogos As New Dialogos("Yes")
+            ventana.cbTraza.Checked = True
+            Assert.Equal("1", clave.GetValue("EscribirTraza"))
+            ventana.btnActualizarLista.PerformClick()
+            Assert.Contains(" clsGestLic GetFile ListaAplicaciones.xml" & vbNewLine, File.ReadAllText(log))
+            ventana.cbTraza.Checked = False
+            Assert.Equal("0", clave.GetValue("EscribirTraza"))
         End Using
     End Sub
 

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports CybeTro
+Imports Microsoft.Win32
 Imports SolidWorks.Interop.sldworks
 Imports SolidWorks.Interop.swconst
 Imports Xunit
@@ -43,6 +44,51 @@ Public Class CybeTroPruebas
         ' ControlPanelTareas needs ElementHost, which Mono lacks: the pane stays empty and the add-in goes on.
         Assert.True(Sw.Panel.Visible)
         Assert.Null(Sw.Panel.GetControl())
+    End Sub
+
+    <Fact>
+    Public Sub Registrar_EscribeLasClavesDelComplementoYDesregistrarLasQuita()
+        Dim addins As String = "SOFTWARE\SolidWorks\Addins\{1355ed38-83b5-4eca-b7af-87990752654a}"
+        Dim inicio As String = "Software\SolidWorks\AddInsStartup\{1355ed38-83b5-4eca-b7af-87990752654a}"
+        SwAddin.RegisterFunction(GetType(SwAddin))
+        Using clave As RegistryKey = Registry.LocalMachine.OpenSubKey(addins)
+            Assert.Equal("CybeTro V2021", clave.GetValue("Title"))
+            Assert.Equal("Colección de herramientas para SolidWorks de Ixrinor", clave.GetValue("Description"))
+        End Using
+        Assert.Equal(1, Registry.CurrentUser.OpenSubKey(inicio).GetValue(Nothing))
+        SwAddin.UnregisterFunction(GetType(SwAddin))
+        Assert.Null(Registry.LocalMachine.OpenSubKey(addins))
+        Assert.Null(Registry.CurrentUser.OpenSubKey(inicio))
+    End Sub
+
+    ''' <summary>
+    ''' Puts in the install folder an AcercaDe.exe that writes its arguments to argumentos.txt,
+    ''' and gives what it wrote once it has run.
+    ''' </summary>
+    Private Function AcercaDeLanzado(ByVal Lanzar As Action) As String
+        Dim programa As String = Path.Combine(Instalacion, "AcercaDe.exe")
+        Dim argumentos As String = Path.Combine(Instalacion, "argumentos.txt")
+        File.WriteAllText(programa, "#!/bin/sh" & vbLf & "echo ""$@"" > """ & argumentos & ".tmp"" && mv """ & argumentos & ".tmp"" """ & argumentos & """" & vbLf)
+        Process.Start("chmod", "+x """ & programa & """").WaitForExit()
+        Lanzar()
+        Dim limite As Date = Now.AddSeconds(10)
+        While Not File.Exists(argumentos) AndAlso Now < limite
+            Threading.Thread.Sleep(100)
+        End While
+        Return File.ReadAllText(argumentos).Trim()
+    End Function
+
+    <Fact>
+    Public Sub AcercaDe_LanzaElProgramaConLaRevisionYLaVersion()
+        Assert.Equal("25.1.0 1.0.0.0", AcercaDeLanzado(Sub() Sw.Ejecutar(Comando("Acerca de..."))))
+    End Sub
+
+    <Fact>
+    Public Sub ConectarSinLista_LanzaAcercaDeYSoloCreaSuComando()
+        File.Delete(Path.Combine(Instalacion, "ListaAplicaciones.xml"))
+        Dim otro As New SldWorks("24.0.0")
+        Assert.Equal("24.0.0 1.0.0.0", AcercaDeLanzado(Sub() Assert.True(New SwAddin().ConnectToSW(otro, 1))))
+        Assert.Equal({"Acerca de..."}, otro.Comandos.Grupos.Single().Items.Select(Function(c) c.Nombre).ToArray())
     End Sub
 
     <Fact>

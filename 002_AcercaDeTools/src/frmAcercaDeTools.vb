@@ -367,7 +367,7 @@ Public Class frmAcercaDeTools
 
         clsGestLic = Nothing
 
-        ToolStripStatusLabel1.Text = resources.GetString("strActualizadaAplicacion")
+        ToolStripStatusLabel1.Text = String.Format(resources.GetString("strActualizadaAplicacion"), "CybeTro")
         instancia.DoEvents()
 
         ' Once set, this flag stays True for the life of the form, so a later list refresh also
