@@ -72,17 +72,19 @@ Public Class AcercaDePruebas
 
     <Fact>
     Public Sub Traza_SeGuardaEnElRegistroYAnadeLasLlamadasAlLog()
-        Dim clave As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\SYVANIX\CybeTro")
-        clave.SetValue("EscribirTraza", "0")
+        ' On Mono, the program closing its handle of a key empties every other open handle of it:
+        ' each read opens the key anew.
+        Dim clave As String = "SOFTWARE\SYVANIX\CybeTro"
+        Registry.LocalMachine.CreateSubKey(clave).SetValue("EscribirTraza", "0")
         Dim log As String = Path.Combine(Path.GetTempPath(), "CybeTro.log")
         File.Delete(log)
         Using ventana As frmAcercaDeTools = Abrir(), dialogos As New Dialogos("Yes")
             ventana.cbTraza.Checked = True
-            Assert.Equal("1", clave.GetValue("EscribirTraza"))
+            Assert.Equal("1", Registry.LocalMachine.OpenSubKey(clave).GetValue("EscribirTraza"))
             ventana.btnActualizarLista.PerformClick()
             Assert.Contains(" clsGestLic GetFile ListaAplicaciones.xml" & vbNewLine, File.ReadAllText(log))
             ventana.cbTraza.Checked = False
-            Assert.Equal("0", clave.GetValue("EscribirTraza"))
+            Assert.Equal("0", Registry.LocalMachine.OpenSubKey(clave).GetValue("EscribirTraza"))
         End Using
     End Sub
 

@@ -8,6 +8,7 @@ Imports Xunit
 Public Class CybeTroPruebas
 
     Private ReadOnly Sw As New SldWorks("25.1.0")
+    Private ReadOnly Complemento As New SwAddin()
 
     ''' <summary>
     ''' Installs a list (About, one Free application, a macro for parts and assemblies, a program
@@ -25,7 +26,7 @@ Public Class CybeTroPruebas
             App("Planos", "exe", "1.5.0.0", "3", "SW", 0, 0, 0, 1),
             App("Cotas", "dll", "1.0.0.0", "5", "SW", 0, 1, 1, 1)}, Path.Combine(Instalacion, "ListaAplicaciones.xml"))
         Using New Dialogos()
-            Assert.True(New SwAddin().ConnectToSW(Sw, 1))
+            Assert.True(Complemento.ConnectToSW(Sw, 1))
         End Using
     End Sub
 
@@ -62,14 +63,15 @@ Public Class CybeTroPruebas
     End Sub
 
     ''' <summary>
-    ''' Puts in the install folder an AcercaDe.exe that writes its arguments to argumentos.txt,
-    ''' and gives what it wrote once it has run.
+    ''' Puts in the install folder a program (AcercaDe.exe unless told) that writes its arguments
+    ''' to argumentos.txt, and gives what it wrote once it has run.
     ''' </summary>
-    Private Function AcercaDeLanzado(ByVal Lanzar As Action) As String
-        Dim programa As String = Path.Combine(Instalacion, "AcercaDe.exe")
+    Private Function AcercaDeLanzado(ByVal Lanzar As Action, Optional ByVal Programa As String = "AcercaDe.exe") As String
+        Programa = Path.Combine(Instalacion, Programa)
+        Directory.CreateDirectory(Path.GetDirectoryName(Programa))
         Dim argumentos As String = Path.Combine(Instalacion, "argumentos.txt")
-        File.WriteAllText(programa, "#!/bin/sh" & vbLf & "echo ""$@"" > """ & argumentos & ".tmp"" && mv """ & argumentos & ".tmp"" """ & argumentos & """" & vbLf)
-        Process.Start("chmod", "+x """ & programa & """").WaitForExit()
+        File.WriteAllText(Programa, "#!/bin/sh" & vbLf & "echo ""$@"" > """ & argumentos & ".tmp"" && mv """ & argumentos & ".tmp"" """ & argumentos & """" & vbLf)
+        Process.Start("chmod", "+x """ & Programa & """").WaitForExit()
         Lanzar()
         Dim limite As Date = Now.AddSeconds(10)
         While Not File.Exists(argumentos) AndAlso Now < limite
@@ -112,6 +114,18 @@ Public Class CybeTroPruebas
         Sw.ActiveDoc = New ModelDoc2(swDocumentTypes_e.swDocPART)
         Sw.Ejecutar(Comando("Cotas"))
         Assert.Same(Sw, AppDomain.CurrentDomain.GetData("ComplementoPrueba"))
+    End Sub
+
+    <Fact>
+    Public Sub ComandoFree_LanzaElProgramaConElProcesoDeSolidWorks()
+        Assert.Equal(CStr(Process.GetCurrentProcess().Id), AcercaDeLanzado(Sub() Sw.Ejecutar(Comando("Libre")), Path.Combine("Libre", "Libre.exe")))
+    End Sub
+
+    <Fact>
+    Public Sub Desconectar_QuitaElGrupoDeComandos()
+        ' Mono has no COM: releasing the host's objects at the end fails.
+        Assert.IsType(Of ArgumentException)(Record.Exception(Function() Complemento.DisconnectFromSW()))
+        Assert.Empty(Sw.Comandos.Grupos)
     End Sub
 
     <Fact>

@@ -46,10 +46,10 @@ Public Class IBToolRSS
             End If
 
             ' A non-success HTTP status throws WebException here and ends in the Catch.
-            Dim stream_response As Stream = CType(requeriment.GetResponse, HttpWebResponse).GetResponseStream()
-            Dim reader As New StreamReader(stream_response)
-            Dim sPagina As String = reader.ReadToEnd
-            reader.Close()
+            Dim sPagina As String
+            Using response As HttpWebResponse = CType(requeriment.GetResponse, HttpWebResponse), stream_response As Stream = response.GetResponseStream(), reader As New StreamReader(stream_response)
+                sPagina = reader.ReadToEnd
+            End Using
             Dim xmlDoc As New XmlDocument()
             ' With no resolver, external DTDs and entities named in the feed are not fetched.
             xmlDoc.XmlResolver = Nothing

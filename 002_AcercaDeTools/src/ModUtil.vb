@@ -93,6 +93,7 @@ Friend Module ModUtil
                 Valor = strValor
                 bolCorrecto = True
             End If
+            myRegistryKey.Close()
         End If
         Return bolCorrecto
     End Function
@@ -109,6 +110,7 @@ Friend Module ModUtil
                 Valor = strValor
                 bolCorrecto = True
             End If
+            myRegistryKey.Close()
         End If
         Return bolCorrecto
     End Function
@@ -117,6 +119,7 @@ Friend Module ModUtil
         Dim myRegistryKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Clave, True)
         If Not myRegistryKey Is Nothing Then
             myRegistryKey.SetValue(SubClave, Valor)
+            myRegistryKey.Close()
         Else
             ' A missing key is created and reopened for writing; if it still cannot be opened, the
             ' value is silently not written.
@@ -124,6 +127,7 @@ Friend Module ModUtil
             myRegistryKey = Registry.CurrentUser.OpenSubKey(Clave, True)
             If Not myRegistryKey Is Nothing Then
                 myRegistryKey.SetValue(SubClave, Valor)
+                myRegistryKey.Close()
             End If
         End If
     End Sub
@@ -132,11 +136,13 @@ Friend Module ModUtil
         Dim myRegistryKey As RegistryKey = Registry.LocalMachine.OpenSubKey(Clave, True)
         If Not myRegistryKey Is Nothing Then
             myRegistryKey.SetValue(SubClave, Valor)
+            myRegistryKey.Close()
         Else
             EscribeClaveREG_HKLM(Clave)
             myRegistryKey = Registry.LocalMachine.OpenSubKey(Clave, True)
             If Not myRegistryKey Is Nothing Then
                 myRegistryKey.SetValue(SubClave, Valor)
+                myRegistryKey.Close()
             End If
         End If
     End Sub
@@ -144,26 +150,26 @@ Friend Module ModUtil
     Public Sub EscribeClaveREG_HKCU(ByVal Clave As String)
         Dim myRegistryKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Clave, True)
         ' CreateSubKey also creates any missing intermediate keys in the path.
-        If myRegistryKey Is Nothing Then Registry.CurrentUser.CreateSubKey(Clave)
+        If myRegistryKey Is Nothing Then Registry.CurrentUser.CreateSubKey(Clave).Close() Else myRegistryKey.Close()
     End Sub
 
     Public Sub EscribeClaveREG_HKLM(ByVal Clave As String)
         Dim myRegistryKey As RegistryKey = Registry.LocalMachine.OpenSubKey(Clave, True)
-        If myRegistryKey Is Nothing Then Registry.LocalMachine.CreateSubKey(Clave)
+        If myRegistryKey Is Nothing Then Registry.LocalMachine.CreateSubKey(Clave).Close() Else myRegistryKey.Close()
     End Sub
 
     'BorraClaveREG_HKCU
     Public Sub BorraClaveREG_HKCU(ByVal Clave As String, ByVal SubClave As String)
         Dim myRegistryKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Clave, True)
         ' DeleteSubKey throws if the subkey is missing or has subkeys of its own.
-        If Not (myRegistryKey Is Nothing) Then myRegistryKey.DeleteSubKey(SubClave)
+        If Not (myRegistryKey Is Nothing) Then myRegistryKey.DeleteSubKey(SubClave) : myRegistryKey.Close()
     End Sub
 
     'BorraValorREG_HKCU
     Public Sub BorraValorREG_HKCU(ByVal Clave As String, ByVal SubClave As String)
         Dim myRegistryKey As RegistryKey = Registry.CurrentUser.OpenSubKey(Clave, True)
         ' DeleteValue throws if the value does not exist.
-        If Not (myRegistryKey Is Nothing) Then myRegistryKey.DeleteValue(SubClave)
+        If Not (myRegistryKey Is Nothing) Then myRegistryKey.DeleteValue(SubClave) : myRegistryKey.Close()
     End Sub
 
     'EscribirLog
@@ -189,10 +195,10 @@ Friend Module ModUtil
     Public Function SerializarInformacionUsuario(ByVal infUsuario As clsInformacionUsuario, ByVal fichero As String) As Boolean
         Try
             ' An existing file is overwritten, not appended to.
-            Dim writer As New IO.StreamWriter(fichero)
-            Dim x As New Xml.Serialization.XmlSerializer(infUsuario.GetType)
-            x.Serialize(writer, infUsuario)
-            writer.Close()
+            Using writer As New IO.StreamWriter(fichero)
+                Dim x As New Xml.Serialization.XmlSerializer(infUsuario.GetType)
+                x.Serialize(writer, infUsuario)
+            End Using
             SerializarInformacionUsuario = True
         Catch ex As Exception
             SerializarInformacionUsuario = False
@@ -201,10 +207,10 @@ Friend Module ModUtil
 
     Public Function SerializarListaAplicaciones(ByRef listaApps As List(Of Aplicacion), ByVal fichero As String) As Boolean
         Try
-            Dim writer As New IO.StreamWriter(fichero)
-            Dim x As New Xml.Serialization.XmlSerializer(listaApps.GetType)
-            x.Serialize(writer, listaApps)
-            writer.Close()
+            Using writer As New IO.StreamWriter(fichero)
+                Dim x As New Xml.Serialization.XmlSerializer(listaApps.GetType)
+                x.Serialize(writer, listaApps)
+            End Using
             SerializarListaAplicaciones = True
         Catch ex As Exception
             SerializarListaAplicaciones = False
@@ -215,11 +221,11 @@ Friend Module ModUtil
         Try
             ' If the file is missing, the argument is left unchanged; if parsing fails afterwards,
             ' it is left as a new empty instance, so always check the result.
-            Dim reader As New IO.StreamReader(fichero)
-            infUsuario = New clsInformacionUsuario
-            Dim x As New Xml.Serialization.XmlSerializer(infUsuario.GetType)
-            infUsuario = CType(x.Deserialize(reader), clsInformacionUsuario)
-            reader.Close()
+            Using reader As New IO.StreamReader(fichero)
+                infUsuario = New clsInformacionUsuario
+                Dim x As New Xml.Serialization.XmlSerializer(infUsuario.GetType)
+                infUsuario = CType(x.Deserialize(reader), clsInformacionUsuario)
+            End Using
             DeserializarInformacionUsuario = True
         Catch ex As Exception
             DeserializarInformacionUsuario = False
@@ -228,11 +234,11 @@ Friend Module ModUtil
 
     Public Function DeserializarListaAplicaciones(ByRef listaApps As List(Of Aplicacion), ByVal fichero As String) As Boolean
         Try
-            Dim reader As New IO.StreamReader(fichero)
-            listaApps = New List(Of Aplicacion)
-            Dim x As New Xml.Serialization.XmlSerializer(listaApps.GetType)
-            listaApps = CType(x.Deserialize(reader), List(Of Aplicacion))
-            reader.Close()
+            Using reader As New IO.StreamReader(fichero)
+                listaApps = New List(Of Aplicacion)
+                Dim x As New Xml.Serialization.XmlSerializer(listaApps.GetType)
+                listaApps = CType(x.Deserialize(reader), List(Of Aplicacion))
+            End Using
             DeserializarListaAplicaciones = True
         Catch ex As Exception
             DeserializarListaAplicaciones = False

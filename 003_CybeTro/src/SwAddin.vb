@@ -41,7 +41,7 @@ Public Class SwAddin
     ''' </summary>
     Private WithEvents swTPV As TaskpaneView
 
-    Public Const mainCmdGroupID As Integer = 0
+    Public Const mainCmdGroupID As Integer = 1
     Public Const mainItemID1 As Integer = 0
     Public Const mainItemID2 As Integer = 1
     Public Const flyoutGroupID As Integer = 91
@@ -249,7 +249,7 @@ Public Class SwAddin
             thisAssembly = System.Reflection.Assembly.GetAssembly(Me.GetType)
 
             Dim ConErr As Integer = 0
-            commandGroup = iCmdMgr.CreateCommandGroup2(1, _
+            commandGroup = iCmdMgr.CreateCommandGroup2(mainCmdGroupID, _
                                                        commandGroupName, _
                                                        commandGroupHint, _
                                                        "", _
@@ -631,7 +631,8 @@ Public Class SwAddin
     End Sub
 
     Public Sub RemoveTaskPanel()
-        ' Expects AddTaskPanel to have created swTPV.
+        ' Nothing to remove when AddTaskPanel failed to create swTPV.
+        If swTPV Is Nothing Then Exit Sub
         swTPV.HideView()
         swTPV.DeleteView()
 
@@ -669,7 +670,16 @@ Public Class SwAddin
                 UsoPart = ColAppsPrt.Item(j)
                 UsoAsm = ColAppsAsm.Item(j)
                 UsoDrw = ColAppsDrw.Item(j)
-                iTipo = ColTipo.Item(j)
+                If IsNumeric(ColTipo.Item(j)) Then
+                    iTipo = ColTipo.Item(j)
+                Else
+                    ' Free, Std and Gold name a tier, not a launch type: the extension gives it.
+                    Select Case LCase(IO.Path.GetExtension(Fich))
+                        Case ".swp" : iTipo = 2
+                        Case ".dll" : iTipo = 5
+                        Case Else : iTipo = 1
+                    End Select
+                End If
 
                 'Comprobar contexto SW
                 If Not ChequearContextoSW(UsoNone, UsoPart, UsoAsm, UsoDrw) Then
