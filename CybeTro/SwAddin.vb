@@ -171,7 +171,7 @@ Public Class SwAddin
     Public Function ConnectToSW(ByVal ThisSW As Object, ByVal Cookie As Integer) As Boolean Implements SolidWorks.Interop.swpublished.SwAddin.ConnectToSW
         Dim i As Integer
         Dim listaApps As List(Of clGestLic.Aplicacion) = Nothing
-        Dim ficheroLog As String = ""
+        Dim pathAplicacion As String = ""
 
         ' Tabs are created for assemblies, drawings and parts.
         Dim TabButtonAsocIDs() As Integer = {swDocumentTypes_e.swDocASSEMBLY, _
@@ -190,7 +190,6 @@ Public Class SwAddin
 
         Dim commandGroup As ICommandGroup
         Dim bmp As New BitmapHandler()
-        Dim thisAssembly As System.Reflection.Assembly
 
         ' Each stage logs and returns False with its own number, (1) to (5), so the log shows
         ' which stage failed. A failure leaves anything built by earlier stages in place.
@@ -204,19 +203,19 @@ Public Class SwAddin
             iSwApp.SetAddinCallbackInfo(0, Me, addinID)
 
             ModUtil.SolidWorksApp = ThisSW
-            ficheroLog = ModUtil.DamePathAplicacion()
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "SwAddIn::PathAplicacion=" & ficheroLog)
+            pathAplicacion = ModUtil.DamePathAplicacion()
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "SwAddIn::PathAplicacion=" & pathAplicacion)
         Catch ex As Exception
-            ' If DamePathAplicacion itself failed, ficheroLog is still empty and the log name
+            ' If DamePathAplicacion itself failed, pathAplicacion is still empty and the log name
             ' is just "CybeTro.log".
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (1) (" & ex.Message & ")")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (1) (" & ex.Message & ")")
             MsgBox("Se ha producido un error al inicializar el complemento " & Titulo & ".dll (1)" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Titulo)
             Return False
         End Try
 
         Try
             'Load Apps configuration
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Empieza lectura de información de aplicaciones")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Empieza lectura de información de aplicaciones")
             Dim obj As New AuxiliarMireZo.clsAuxiliarMireZo
             ModUtil.VersionMireZomatica = obj.DameVersionFichero(System.Reflection.Assembly.GetExecutingAssembly.Location)
 
@@ -237,16 +236,14 @@ Public Class SwAddin
             End If
 
         Catch ex As Exception
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (2) (" & ex.Message & ")")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (2) (" & ex.Message & ")")
             MsgBox("Se ha producido un error al inicializar el complemento " & Titulo & ".dll (2)" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Titulo)
             Return False
         End Try
 
         Try
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se crea CommandManager")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se crea CommandManager")
             iCmdMgr = iSwApp.GetCommandManager(Cookie)
-
-            thisAssembly = System.Reflection.Assembly.GetAssembly(Me.GetType)
 
             Dim ConErr As Integer = 0
             commandGroup = iCmdMgr.CreateCommandGroup2(mainCmdGroupID, _
@@ -257,10 +254,10 @@ Public Class SwAddin
 
             ' Icon strips are read from the application path, not the assembly folder, so they
             ' must be installed there.
-            commandGroup.LargeIconList = ficheroLog + "IbTools24.png"
-            commandGroup.SmallIconList = ficheroLog + "IbTools16.png"
-            commandGroup.LargeMainIcon = ficheroLog + "MireZo24.png"
-            commandGroup.SmallMainIcon = ficheroLog + "MireZo16.png"
+            commandGroup.LargeIconList = pathAplicacion + "IbTools24.png"
+            commandGroup.SmallIconList = pathAplicacion + "IbTools16.png"
+            commandGroup.LargeMainIcon = pathAplicacion + "MireZo24.png"
+            commandGroup.SmallMainIcon = pathAplicacion + "MireZo16.png"
 
             Dim posMenu As Integer = 3
 
@@ -273,7 +270,7 @@ Public Class SwAddin
             ColTipo = New Collection
 
             If listaApps IsNot Nothing Then
-                ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se añaden CommandItems")
+                ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se añaden CommandItems")
                 For i = 0 To listaApps.Count - 1
                     Dim app As clGestLic.Aplicacion
                     app = listaApps(i)
@@ -393,14 +390,14 @@ Public Class SwAddin
             ' commandGroup.CommandID for each item.
             commandGroup.Activate()
         Catch ex As Exception
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (3) (" & ex.Message & ")")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (3) (" & ex.Message & ")")
             MsgBox("Se ha producido un error al inicializar el complemento " & Titulo & ".dll (3)" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Titulo)
             Return False
         End Try
 
         'Tab del panel de controles
         Try
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se añaden CommandTabs")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se añaden CommandTabs")
 
             Dim bHasTabBox As Boolean
             For Each nTabType As Integer In TabButtonAsocIDs
@@ -529,12 +526,11 @@ Public Class SwAddin
                     End If
                 End If
             Next
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Añadidos CommandTabs")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Añadidos CommandTabs")
 
-            thisAssembly = Nothing
             bmp.Dispose()
         Catch ex As Exception
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (4) (" & ex.Message & ")")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (4) (" & ex.Message & ")")
             MsgBox("Se ha producido un error al inicializar el complemento " & Titulo & ".dll (4)" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "MireZomática")
             Return False
         End Try
@@ -547,7 +543,7 @@ Public Class SwAddin
             ModUtil.VersionSW = iSwApp.RevisionNumber
             ModUtil.NumSerieSW = ModUtil.DameNumeroSerieSW()
 
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se añade panel de tareas")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se añade panel de tareas")
             AddTaskPanel()
 
             SwEventPtr = iSwApp
@@ -555,9 +551,9 @@ Public Class SwAddin
             openDocs = New Hashtable()
 
             ConnectToSW = True
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Finalizado correctamente ConnectToSW")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Finalizado correctamente ConnectToSW")
         Catch ex As Exception
-            ModUtil.EscribirLog(ficheroLog + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (5) (" & ex.Message & ")")
+            ModUtil.EscribirLog(pathAplicacion + Titulo & ".log", "Se ha producido un error al inicializar el complemento " & Titulo & ".dll (5) (" & ex.Message & ")")
             MsgBox("Se ha producido un error al inicializar el complemento " & Titulo & ".dll (5)" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, Titulo)
             Return False
         End Try
@@ -620,7 +616,7 @@ Public Class SwAddin
         Try
             swTPV = SwApp.CreateTaskpaneView2(iconPath, title)
 
-            Dim taskUserControl = swTPV.AddControl(taskPaneCOM, "")
+            swTPV.AddControl(taskPaneCOM, "")
             swTPV.ShowView()
 
             ModUtil.EscribirLog(ModUtil.DamePathAplicacion() + Titulo & ".log", "SwAddIn::AddTaskPanel finalizado")
