@@ -78,15 +78,9 @@ Public Class ControlPanelTareas
 
             miControlWPF.VersionSW = miVersionSW
 
-            Dim idioma As String
-            idioma = resources.GetString("lbUrlNoticias.Text")
-            miControlWPF.UrlNoticias = idioma
-
-            idioma = resources.GetString("lbUrlPortal.Text")
-            miControlWPF.UrlPortal = idioma
-
-            idioma = resources.GetString("lbPortalClientes.Text")
-            miControlWPF.PortalClientes = idioma
+            miControlWPF.UrlNoticias = resources.GetString("lbUrlNoticias.Text")
+            miControlWPF.UrlPortal = resources.GetString("lbUrlPortal.Text")
+            miControlWPF.PortalClientes = resources.GetString("lbPortalClientes.Text")
         Catch ex As Exception
             EscribirLog(DamePathAplicacion() + "CybeTro.log", "Error al crear un nuevo panel de tareas WPF (" & ex.Message & ")")
             ' The next block uses miControlWPF, so it is skipped when creation fails.
@@ -197,14 +191,14 @@ Public Class ControlPanelTareas
         Dim AcercaDeUac, AcercaDeFree As Boolean
 
 
-        Dim ObjLicencia As AuxiliarMireZo.clsAuxiliarMireZo
+        Dim ObjAuxiliar As AuxiliarMireZo.clsAuxiliarMireZo
         Dim PathApp As String
-        ObjLicencia = New AuxiliarMireZo.clsAuxiliarMireZo
+        ObjAuxiliar = New AuxiliarMireZo.clsAuxiliarMireZo
 
         PathApp = DamePathAplicacion()
-        ObjLicencia.AcercaDe_UAC(PathApp, miVersionSW, miVersionToolsSyvanix, AcercaDeUac, AcercaDeFree)
+        ObjAuxiliar.AcercaDe_UAC(PathApp, miVersionSW, miVersionToolsSyvanix, AcercaDeUac, AcercaDeFree)
 
-        ObjLicencia = Nothing
+        ObjAuxiliar = Nothing
     End Sub
 
 
